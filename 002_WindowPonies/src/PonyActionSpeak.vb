@@ -1,0 +1,41 @@
+Partial Public Class PonyActionSpeak
+    Inherits PonyAction
+
+    Dim text As String
+    Dim duration As String
+
+    Public Overrides Sub initialize()
+        ' With speaking disabled the action ends before its first update, so no tooltip is ever
+        ' shown.
+        If Pony.disableSpeaking Then
+            Me.hasEnded = True
+        Else
+            Me.hasEnded = False
+
+        End If
+    End Sub
+
+    Public Overrides Sub update()
+        If hasEnded Then Exit Sub
+
+        ownerPony.speakText.SetToolTip(Me.ownerPony, text)
+        ownerPony.speakText.Show(text, ownerPony, duration)
+        hasEnded = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Needs two fields plus an optional third, which defaults to 0. A comma inside the spoken text
+    ''' adds a field, so that line gives Nothing.
+    ''' </summary>
+    Public Shared Function fromString(ByRef str As String, ByRef pony As Pony) As PonyActionSpeak
+        Dim test() As String = str.Split(",")
+        If test.Length = 3 Then
+            Return New PonyActionSpeak(test(0), test(1), pony, test(2))
+        End If
+        If test.Length = 2 Then
+            Return New PonyActionSpeak(test(0), test(1), pony, 0)
+        End If
+        Return Nothing
+    End Function
+End Class

@@ -1,0 +1,49 @@
+Imports System.Drawing
+Imports System.IO
+Partial Public Class PonyActionSpeechBubble
+    Inherits PonyAction
+
+    Dim bubble As Image
+    Dim duration As String
+
+    Public Overrides Sub initialize()
+        ' With speaking disabled the action ends before its first update, so no bubble starts.
+        If Pony.disableSpeaking Then
+            Me.hasEnded = True
+        Else
+            Me.hasEnded = False
+
+        End If
+    End Sub
+
+    Public Overrides Sub update()
+        If hasEnded Then Exit Sub
+
+        ' The bubble is started once and the action ends on the same tick.
+        ownerPony.bubble.startBubble(bubble, duration)
+        hasEnded = True
+
+    End Sub
+
+    ''' <summary>
+    ''' The first field is an image file name, trimmed and joined to path. The second and optional
+    ''' third fields go to the constructor, with 0 when the third is absent. Other field counts
+    ''' return Nothing.
+    ''' </summary>
+    Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionSpeechBubble
+        Dim test() As String = str.Split(",")
+        Dim pathString As String
+        Dim imag As Image
+        If test.Length = 3 Then
+            pathString = path & IO.Path.DirectorySeparatorChar & test(0).Trim
+            imag = CachedImageLoader.load(pathString)
+            Return New PonyActionSpeechBubble(imag, test(1), pony, test(2))
+        End If
+        If test.Length = 2 Then
+            pathString = path & IO.Path.DirectorySeparatorChar & test(0).Trim
+            imag = CachedImageLoader.load(pathString)
+            Return New PonyActionSpeechBubble(imag, test(1), pony, 0)
+        End If
+        Return Nothing
+    End Function
+End Class
