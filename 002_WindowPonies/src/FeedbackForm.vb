@@ -42,7 +42,7 @@ Public Class FeedbackForm
                 End If
             End With
             Dim mailClient As New SmtpClient
-            mailClient.Host = "smtp.gmail.com"
+            mailClient.Host = Configuration.ConfigurationManager.AppSettings("mailHost")
             mailClient.Credentials = New System.Net.NetworkCredential("feedback.sender@mail.example", "YOUR_SMTP_PASSWORD")
             mailClient.EnableSsl = True
             mailClient.Send(message)

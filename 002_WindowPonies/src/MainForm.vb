@@ -48,8 +48,8 @@ Public Class MainForm
 
         For Each ponyFolder As String In pont
 
-            ' Only folders holding a pony.ini are offered.
-            If (My.Computer.FileSystem.FileExists(ponyFolder & Path.DirectorySeparatorChar & "pony.ini")) Then
+            ' Only folders holding a Pony.ini are offered.
+            If (My.Computer.FileSystem.FileExists(ponyFolder & Path.DirectorySeparatorChar & "Pony.ini")) Then
                 Dim cb As New CheckBox()
                 ' The box text is the bare folder name; launching and autostart rebuild the path
                 ' from it, and it is what gets saved.

@@ -75,7 +75,7 @@ Partial Class Pony
         '
         'speakText
         '
-        Me.speakText.AutomaticDelay = 0
+        Me.speakText.AutomaticDelay = 1
         Me.speakText.BackColor = System.Drawing.Color.White
         Me.speakText.ForeColor = System.Drawing.Color.Black
         Me.speakText.IsBalloon = True

@@ -8,6 +8,11 @@ Partial Public Class PonyActionChain
 
     Private current As Integer
 
+    Public Sub New(ByRef actions As List(Of PonyAction), ByRef owner As Pony, ByVal _chance As Integer)
+        MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
+        chainedActions = actions
+    End Sub
+
     'Called when the action should initialize itself and prepare to run next update.
     Public Overrides Sub initialize()
         hasEnded = False

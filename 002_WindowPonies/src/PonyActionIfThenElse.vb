@@ -33,6 +33,15 @@ Partial Public Class PonyActionIfThenElse
     Dim del As MyDelegateCallBack
     Dim allPossibleWindows As List(Of Integer)
 
+    Public Sub New(ByRef _conditions As List(Of PossibleConditions), ByRef _actionTrue As PonyAction, ByRef _actionFalse As PonyAction, ByRef owner As Pony, ByVal _chance As Integer)
+        MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
+        conditions = _conditions
+        actionTrue = _actionTrue
+        actionFalse = _actionFalse
+        del = New MyDelegateCallBack(AddressOf EnumProc)
+        allPossibleWindows = New List(Of Integer)
+    End Sub
+
 
     ''' <summary>
     ''' EnumWindows callback. It always returns 1 so enumeration runs through every window, and it

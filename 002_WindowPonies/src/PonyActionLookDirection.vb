@@ -1,6 +1,11 @@
 Partial Public Class PonyActionLookDirection
     Inherits PonyAction
     Dim direction As Boolean
+
+    Public Sub New(ByVal _direction As Boolean, ByRef owner As Pony, ByVal _chance As Integer)
+        MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
+        direction = _direction
+    End Sub
     Public Overrides Sub initialize()
         Me.hasEnded = False
     End Sub

@@ -4,6 +4,12 @@ Partial Public Class PonyActionSpeak
     Dim text As String
     Dim duration As String
 
+    Public Sub New(ByVal _text As String, ByVal _duration As String, ByRef owner As Pony, ByVal _chance As Integer)
+        MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
+        text = _text
+        duration = _duration
+    End Sub
+
     Public Overrides Sub initialize()
         ' With speaking disabled the action ends before its first update, so no tooltip is ever
         ' shown.

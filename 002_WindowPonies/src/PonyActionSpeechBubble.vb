@@ -6,6 +6,12 @@ Partial Public Class PonyActionSpeechBubble
     Dim bubble As Image
     Dim duration As String
 
+    Public Sub New(ByRef _bubble As Image, ByVal _duration As String, ByRef owner As Pony, ByVal _chance As Integer)
+        MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
+        bubble = _bubble
+        duration = _duration
+    End Sub
+
     Public Overrides Sub initialize()
         ' With speaking disabled the action ends before its first update, so no bubble starts.
         If Pony.disableSpeaking Then
