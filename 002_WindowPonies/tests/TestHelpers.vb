@@ -27,8 +27,27 @@ Friend Module TestHelpers
         Return p
     End Function
 
-    ''' <summary>Closes every pony still open, so the shared lists start empty.</summary>
+    Private ReadOnly windows As New List(Of Form)
+
+    ''' <summary>Opens a plain borderless window at the given screen bounds, closed after the test.</summary>
+    Friend Function OpenWindow(bounds As Rectangle) As Form
+        Dim window As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = bounds}
+        window.Show()
+        window.Bounds = bounds
+        windows.Add(window)
+        Pump(150)
+        Return window
+    End Function
+
+    ''' <summary>Closes every pony and window still open, so the shared lists start empty.</summary>
     Friend Sub CloseAllPonies()
+        For Each window In windows
+            window.Dispose()
+        Next
+        windows.Clear()
+        For Each f In Application.OpenForms.OfType(Of MainForm).ToList()
+            f.Dispose()
+        Next
         While Pony.allPonies.Count > 0
             Pony.allPonies(0).Close()
         End While
@@ -38,6 +57,16 @@ Friend Module TestHelpers
         Pony.disableInteractions = False
         Pony.enableMultiscreen = False
     End Sub
+
+    ''' <summary>A Random whose draws are set by the test.</summary>
+    Friend Class FixedRandom
+        Inherits Random
+        Friend value As Integer
+
+        Public Overrides Function [Next](maxValue As Integer) As Integer
+            Return value
+        End Function
+    End Class
 
     Friend Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
