@@ -8,7 +8,10 @@ Public Class WindowTests
         WorkFolder()
         Return Launch(MakePony("Stander",
                               "noGround:fallAction:0,10,fall.png,fall.png",
-                              "randomAction:rockyStand:0,0,60000,60000,false,stand.png,stand.png,10"))
+                              "left:lookDirection:left",
+                              "right:lookDirection:right",
+                              "randomAction:rockyStand:0,0,60000,60000,false,stand.png,stand.png,10",
+                              "randomAction:ifThenElse:flyableWindow,left,right"))
     End Function
 
     ''' <summary>Drops the pony above window and waits until it stands on it.</summary>
@@ -71,7 +74,25 @@ Public Class WindowTests
     End Sub
 
     <Fact>
-    Public Sub GotoRandomWindow_leaves_out_its_own_small_and_covered_windows()
+    Public Sub IfThenElse_finds_a_flyable_window_only_where_one_is_open()
+        Test(Sub()
+                 Dim p = Stander()
+                 p.moveTimer.Stop()
+                 Dim fly = p.optionalActions(1)
+                 p.lookingRight = False
+                 fly.initialize()
+                 fly.update()
+                 Assert.True(p.lookingRight)
+
+                 OpenWindow(New Rectangle(300, 300, 120, 100))
+                 fly.initialize()
+                 fly.update()
+                 Assert.False(p.lookingRight)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GotoRandomWindow_leaves_out_its_own_small_and_covered_windows_and_walks_to_another()
         Test(Sub()
                  Dim p = Stander()
                  p.SetDesktopLocation(20, 100)
@@ -90,6 +111,14 @@ Public Class WindowTests
                  go.update()
                  Assert.InRange(go.xDestination, 500, 620 - 40)
                  Assert.Equal(300 - p.PonyPicture.Image.Height, go.yDestination)
+                 For steps = 1 To 500
+                     If go.hasEnded Then Exit For
+                     go.move()
+                     go.update()
+                 Next
+                 Assert.True(go.hasEnded)
+                 Assert.Equal(target.Handle.ToInt32(), p.windowPointer)
+                 Assert.Equal(300 - p.PonyPicture.Image.Height + 8, p.Top)
              End Sub)
     End Sub
 End Class
