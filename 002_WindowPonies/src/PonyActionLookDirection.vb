@@ -6,6 +6,7 @@ Partial Public Class PonyActionLookDirection
         MyBase.New(0, 0, Nothing, Nothing, owner, _chance)
         direction = _direction
     End Sub
+
     Public Overrides Sub initialize()
         Me.hasEnded = False
     End Sub
