@@ -31,7 +31,7 @@ Friend Module TestHelpers
 
     ''' <summary>Opens a plain borderless window at the given screen bounds, closed after the test.</summary>
     Friend Function OpenWindow(bounds As Rectangle) As Form
-        Dim window As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = bounds}
+        Dim window As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual}
         window.Show()
         window.Bounds = bounds
         windows.Add(window)
