@@ -103,8 +103,23 @@ Public Class ActionTests
         WithPony(Sub()
                      Assert.True(Run(pony.optionalActions(4)).hasEnded)
                      Assert.Equal("Hello", pony.speakText.GetToolTip(pony))
+                     pony.moveTimer.Stop()
+                     StandOnScreenBottom(True)
                      Assert.True(Run(pony.optionalActions(5)).hasEnded)
-                     Assert.True(pony.bubble.mainTimer.Enabled)
+                     Dim bubble = pony.bubble
+                     Assert.True(bubble.mainTimer.Enabled)
+                     Assert.True(bubble.Visible)
+                     Assert.Same(CachedImageLoader.load(IO.Path.Combine("ponies", "Tester", "bubble.png")), bubble.bubblePicture.Image)
+                     Pump(300)
+                     Assert.InRange(bubble.Left + bubble.Width / 2 - (pony.Left + pony.Width / 2), -1, 1)
+                     Assert.Equal(pony.Top, bubble.Bottom)
+                     Dim centre = bubble.PointToScreen(New Point(bubble.bubblePicture.Width \ 2, bubble.bubblePicture.Height \ 2))
+                     Using shot As New Bitmap(1, 1)
+                         Graphics.FromImage(shot).CopyFromScreen(centre, Point.Empty, shot.Size)
+                         Assert.Equal(Color.White.ToArgb(), shot.GetPixel(0, 0).ToArgb())
+                     End Using
+                     Pump(1500, Function() Not bubble.Visible)
+                     Assert.False(bubble.Visible)
                  End Sub)
     End Sub
 End Class

@@ -4,8 +4,15 @@
  * It answers only the functions the program declares, from the X display it runs on:
  * top-level windows are the children of the root window, and each is named by its
  * first child where it has one (a Mono form's Handle), else by itself.
+ * ShowWindow does what Windows does for a window of the program's own WinForms: it has the
+ * toolkit show that control (System.Windows.Forms.Control.FromHandle(hwnd).Show(), through
+ * Mono's embedding API, whose functions the running mono process exports); any other window
+ * is mapped and raised.
  */
 #include <X11/Xlib.h>
+#include <mono/jit/jit.h>
+#include <mono/metadata/assembly.h>
+#include <stdint.h>
 #include <stdlib.h>
 
 typedef struct { int left, top, right, bottom; } RECT;
@@ -157,10 +164,34 @@ int EnumWindows(EnumProc callback, int lParam)
     return 1;
 }
 
+/* Shows the program's WinForms control named by hwnd as the toolkit does; 0 when hwnd names none. */
+static int showControl(int hwnd)
+{
+    static MonoClass *control;
+    MonoObject *found, *error = NULL;
+    intptr_t handle = (intptr_t)(unsigned int)hwnd;
+    void *args[] = { &handle };
+    if (!control) {
+        MonoAssemblyName *name = mono_assembly_name_new("System.Windows.Forms");
+        MonoAssembly *forms = name ? mono_assembly_loaded(name) : NULL;
+        if (forms)
+            control = mono_class_from_name(mono_assembly_get_image(forms), "System.Windows.Forms", "Control");
+        if (!control)
+            return 0;
+    }
+    found = mono_runtime_invoke(mono_class_get_method_from_name(control, "FromHandle", 1), NULL, args, &error);
+    if (!found || error)
+        return 0;
+    mono_runtime_invoke(mono_class_get_method_from_name(control, "Show", 0), found, NULL, &error);
+    return !error;
+}
+
 int ShowWindow(int hwnd, int command)
 {
     Window top;
     (void)command;
+    if (hwnd && showControl(hwnd))
+        return 1;
     if (!hwnd || !display() || !(top = topLevel((Window)(unsigned int)hwnd)))
         return 0;
     XMapSubwindows(dpy, top);
