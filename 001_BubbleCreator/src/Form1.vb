@@ -22,6 +22,11 @@ Public Class Form1
 		'Plan B for sanity:
 		'replace the border... or simply get the color from there (seems to work as long as it's one color only o.O )
 
+		If IsNothing(pointer) Then
+			MessageBox.Show("You should select a Skin before creating a Speech Bubble.", "error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+			Exit Sub
+		End If
+
 		'Message
 		Dim tmp As New Bitmap(1, 1)
 		' A Graphics is needed to measure text before the real size is known, so a 1x1 bitmap
@@ -36,7 +41,7 @@ Public Class Form1
 		width += cornerWidth + cutiemark.Width + 4
 
 		'Cutiemark
-		If height < cutiemark.Height + cornerHeight + 8 Then
+		If height < cutiemark.Height + pointer.Height + 8 Then
 			height = cutiemark.Height + pointer.Height + 8
 		End If
 
@@ -46,6 +51,8 @@ Public Class Form1
 
 		End If
 
+		g.Dispose()
+		tmp.Dispose()
 		tmp = New Bitmap(width, height)
 		g = Graphics.FromImage(tmp)
 
@@ -133,6 +140,9 @@ Public Class Form1
 			g.DrawString(messageTB.Text, FontDialog1.Font, New SolidBrush(Color.Black), cmEndX, msgGlobalY)
 		End If
 
+		g.Dispose()
+		redraw.Dispose()
+		If Not IsNothing(previewPB.Image) Then previewPB.Image.Dispose()
 		previewPB.Image = tmp
 	End Sub
 
@@ -246,6 +256,9 @@ Public Class Form1
 	End Function
 
 	Private Sub updateSkin()
+		For Each old As Bitmap In {pointer, cutiemark, cornerTL, cornerTR, cornerBL, cornerBR}
+			If Not IsNothing(old) Then old.Dispose()
+		Next
 		pointer = New Bitmap("skins" & IO.Path.DirectorySeparatorChar & skinCB.SelectedItem.ToString & IO.Path.DirectorySeparatorChar & "pointer.gif")
 		cutiemark = New Bitmap("skins" & IO.Path.DirectorySeparatorChar & skinCB.SelectedItem.ToString & IO.Path.DirectorySeparatorChar & "cutiemark.gif")
 		cornerTL = New Bitmap("skins" & IO.Path.DirectorySeparatorChar & skinCB.SelectedItem.ToString & IO.Path.DirectorySeparatorChar & "corner.gif")

@@ -63,13 +63,15 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Start_reports_a_missing_skins_folder_and_an_empty_one()
+    Public Sub Start_reports_a_missing_skins_folder_and_an_empty_one_and_Update_Preview_asks_for_a_skin()
         Ui(Sub()
                WorkFolder()
                For Each round In {1, 2}
                    Using form As New Form1()
                        Assert.Equal({"error"}, AnswerDialogs(AddressOf form.Show, DialogResult.OK))
                        Assert.Equal(0, form.skinCB.Items.Count)
+                       Assert.Equal({"error"}, AnswerDialogs(AddressOf form.updateButton.PerformClick, DialogResult.OK))
+                       Assert.Null(form.previewPB.Image)
                    End Using
                    Directory.CreateDirectory(Path.Combine("skins", "empty"))
                Next
@@ -105,6 +107,16 @@ Public Class Form1Tests
                        Assert.Equal(30 + 15 + 8, image.Height)
                        Assert.Equal(Border.ToArgb(), image.GetPixel(20, 0).ToArgb())
                        Assert.Equal(0, image.GetPixel(0, 0).A)
+
+                       ' A pointer taller than the corner still leaves the cutie mark its margins
+                       ' above the pointer.
+                       AddSkin("tall")
+                       Using tall As New Bitmap(20, 25)
+                           tall.Save(Path.Combine("skins", "tall", "pointer.gif"), Imaging.ImageFormat.Gif)
+                       End Using
+                       form.skinCB.Items.Add("tall")
+                       form.skinCB.SelectedItem = "tall"
+                       Assert.Equal(30 + 25 + 8, Preview(form).Height)
                    End Sub)
     End Sub
 
