@@ -41,17 +41,23 @@ Public Class FeedbackForm
                     .Attachments.Add(New Attachment(attachmentTB.Text))
                 End If
             End With
-            Dim mailClient As New SmtpClient
-            mailClient.Host = Configuration.ConfigurationManager.AppSettings("mailHost")
-            mailClient.Credentials = New System.Net.NetworkCredential("feedback.sender@mail.example", "YOUR_SMTP_PASSWORD")
-            mailClient.EnableSsl = True
-            mailClient.Send(message)
+            Using mailClient As New SmtpClient
+                mailClient.Host = Configuration.ConfigurationManager.AppSettings("mailHost")
+                mailClient.Credentials = New System.Net.NetworkCredential("feedback.sender@mail.example", "YOUR_SMTP_PASSWORD")
+                mailClient.EnableSsl = True
+                mailClient.Send(message)
+            End Using
             statusLabel.Text = "sending successfull"
             MessageBox.Show("Sending successfull. Thanks for your feedback brony!", "success", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Close()
         Catch ex As Exception
             statusLabel.Text = "error"
             MessageBox.Show(ex.Message, "error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            ' Releases the attached file, on success and on failure alike. Mono's MailMessage.Dispose
+            ' leaves the attachments open, so they are disposed first.
+            message.Attachments.Dispose()
+            message.Dispose()
         End Try
     End Sub
 

@@ -58,8 +58,9 @@ Public Class Pony
         ponyName = splitPath(splitPath.Length - 1)
 
 
+        Dim reader As IO.StreamReader = Nothing
         Try
-            Dim reader As New IO.StreamReader(path & System.IO.Path.DirectorySeparatorChar & "Pony.ini")
+            reader = New IO.StreamReader(path & System.IO.Path.DirectorySeparatorChar & "Pony.ini")
             Dim lines As New Dictionary(Of String, PonyAction)
             While reader.EndOfStream = False                                        'for every line in our pony file
                 Dim offset As Integer = 0
@@ -194,6 +195,8 @@ Public Class Pony
         Catch ex As AccessViolationException
             MessageBox.Show("Critical Error, aborting creation of pony. Please restart the Application Details: " & ex.Message)
             Exit Sub
+        Finally
+            If Not IsNothing(reader) Then reader.Close()
         End Try
 
         ' pickRandomAction relies on this sum of all optional chances.

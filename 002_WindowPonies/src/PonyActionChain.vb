@@ -85,7 +85,7 @@ Partial Public Class PonyActionChain
         Else
             For i As Integer = 0 To parts.Count - 1
                 Try
-                    actionList.Add(ownNameActions(parts(i)))
+                    actionList.Add(ownNameActions(parts(i).ToLower()))
                 Catch e As KeyNotFoundException
                     Return Nothing
                 End Try

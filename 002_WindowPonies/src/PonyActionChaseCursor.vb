@@ -59,6 +59,8 @@ Public Class PonyActionChaseCursor
         yDestination = Cursor.Position.Y
 
         distance = Math.Sqrt((((ownerPony.Location.X + ponyImageRight.Width / 2) - xDestination) ^ 2) + (((ownerPony.Location.Y + ponyImageRight.Height / 2) - yDestination) ^ 2))
+        ' On the centre itself there is no direction to take; a distance of 1 there gives speed 0.
+        If distance = 0 Then distance = 1
 
         ' There are three bands, measured from the image centre. Beyond toleration it approaches.
         ' Between toleration/1.2 and toleration it stands still. Inside toleration/1.2 it backs

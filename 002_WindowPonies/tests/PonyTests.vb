@@ -93,6 +93,29 @@ Public Class PonyTests
     End Sub
 
     <Fact>
+    Public Sub ChaseCursor_walks_to_the_pointer_backs_away_close_to_it_and_ends_when_chasing_is_disabled()
+        Test(Sub()
+                 Dim p = Shipped("Applejack")
+                 p.moveTimer.Stop()
+                 Dim chase = p.optionalActions(3)
+                 p.currentAction = chase
+                 chase.initialize()
+                 ' The 40x32 picture at (200, 300) has its centre at (220, 316); the speed is 3.
+                 For Each pointer In {(New Point(520, 316), 3), (New Point(230, 316), -3), (New Point(220, 316), 0)}
+                     p.SetDesktopLocation(200, 300)
+                     Cursor.Position = pointer.Item1
+                     chase.update()
+                     chase.move()
+                     Assert.Equal(200 + pointer.Item2, p.Left)
+                 Next
+
+                 Pony.disableCursorChasing = True
+                 chase.initialize()
+                 Assert.True(chase.hasEnded)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Two_ponies_that_meet_face_to_face_interact()
         Test(Sub()
                  WorkFolder()
