@@ -60,12 +60,12 @@ Public Class Form1
 		Dim x1, y1, x2, y2, x3, y3, x4, y4, x5, y5 As Integer
 		x1 = 0
 		y1 = 0
-		x2 = tmp.Width - cornerWidth - 0
+		x2 = tmp.Width - cornerWidth
 		y2 = 0
 		x3 = 0
 		' The bottom pointer.Height rows are left for the pointer.
 		y3 = tmp.Height - cornerHeight - pointer.Height
-		x4 = tmp.Width - cornerWidth - 0
+		x4 = tmp.Width - cornerWidth
 		y4 = tmp.Height - cornerHeight - pointer.Height
 
 		x5 = x4 - 30 + pointerOffsetNUD.Value
@@ -134,8 +134,7 @@ Public Class Form1
 		makeDoublesTransparent(x4 + cornerWidth - 2 - 4, y4 + cornerHeight - 2, tmp)
 
 		If borderColorCB.Checked Then
-			' getDarkerColor has no declared return type, so its result is cast back to Color.
-			g.DrawString(messageTB.Text, FontDialog1.Font, New SolidBrush(CType(getDarkerColor(borderColor, brightnessNUD.Value), Color)), cmEndX, msgGlobalY)
+			g.DrawString(messageTB.Text, FontDialog1.Font, New SolidBrush(getDarkerColor(borderColor, brightnessNUD.Value)), cmEndX, msgGlobalY)
 		Else
 			g.DrawString(messageTB.Text, FontDialog1.Font, New SolidBrush(Color.Black), cmEndX, msgGlobalY)
 		End If
@@ -223,7 +222,7 @@ Public Class Form1
 	''' Adds factor to R, G and B, clamps each to 0..255 and keeps alpha. For example (100, 50, 200)
 	''' with -60 gives (40, 0, 140). brightnessNUD allows -255..255, and positive values brighten.
 	''' </summary>
-	Private Function getDarkerColor(ByRef col As Color, ByRef factor As Integer)
+	Private Function getDarkerColor(ByRef col As Color, ByRef factor As Integer) As Color
 
 		Dim r, g, b As Integer
 		r = col.R
