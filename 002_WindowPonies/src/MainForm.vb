@@ -30,7 +30,7 @@ Public Class MainForm
             Next
         End If
 
-        Dim pont = My.Computer.FileSystem.GetDirectories(Environment.CurrentDirectory & Path.DirectorySeparatorChar & "ponies")
+        Dim ponyFolders = My.Computer.FileSystem.GetDirectories(Environment.CurrentDirectory & Path.DirectorySeparatorChar & "ponies")
         Dim t = 0
         ' CheckedChanged fires only when the value differs from the unchecked default, so a saved
         ' False leaves the matching Pony field untouched.
@@ -46,7 +46,7 @@ Public Class MainForm
         End If
 
 
-        For Each ponyFolder As String In pont
+        For Each ponyFolder As String In ponyFolders
 
             ' Only folders holding a Pony.ini are offered.
             If (My.Computer.FileSystem.FileExists(ponyFolder & Path.DirectorySeparatorChar & "Pony.ini")) Then
@@ -134,7 +134,7 @@ Public Class MainForm
 
     End Sub
     'pony time button
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ponyTimeButton.Click
+    Private Sub ponyTimeButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ponyTimeButton.Click
         For Each o In ponySelectionPanel.Controls
             If o.GetType() Is GetType(CheckBox) AndAlso o.checked Then
                 ' Unticking as each pony starts means a second click does not launch it again.

@@ -378,7 +378,7 @@ Public Class Pony
         End If
     End Sub
 
-    Private Sub ponyDragByVal(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PonyPicture.MouseMove
+    Private Sub ponyDragMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PonyPicture.MouseMove
         If notDragged = False Then      'all we have to do is move the pony with respect to the mouse's movement
             Me.SetDesktopLocation(Cursor.Position.X - point.X, Cursor.Position.Y - point.Y)
         End If

@@ -173,7 +173,7 @@ Public Class MainFormTests
                  Pump(200)
                  CallPrivate(p, "ponyDragStart", p.PonyPicture, New MouseEventArgs(MouseButtons.Left, 1, 5, 6, 0))
                  Cursor.Position = New Point(300, 200)
-                 CallPrivate(p, "ponyDragByVal", p.PonyPicture, New MouseEventArgs(MouseButtons.None, 0, 5, 6, 0))
+                 CallPrivate(p, "ponyDragMove", p.PonyPicture, New MouseEventArgs(MouseButtons.None, 0, 5, 6, 0))
                  Assert.Equal(New Point(295, 194), p.Location)
                  Pump(200)
                  Assert.Equal(New Point(295, 194), p.Location)
