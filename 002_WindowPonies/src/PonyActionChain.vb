@@ -59,18 +59,15 @@ Partial Public Class PonyActionChain
 
     'Enter value as the last parameter to specify a chance (in whole number percents) this action has of getting randomly picked by the owning pony.
     Public Shared Function fromString(ByRef str As String, ByRef ownNameActions As Dictionary(Of String, PonyAction), ByRef pony As Pony) As PonyActionChain
-        Dim s As String = str
-
         ' The last part is taken as the chance only if it parses as an integer; otherwise every
         ' part is an action name. For example, "walk,fall,25" gives two steps with chance 25. Any
         ' unknown name makes the whole chain Nothing.
-        Dim parts() As String = s.Split(",")
+        Dim parts() As String = str.Split(",")
 
         Dim actionList As New List(Of PonyAction)
 
-        Dim someOutput As String = parts(parts.Count - 1)
         Dim optional_chance As Integer = 0
-        Dim hasChance As Boolean = Integer.TryParse(someOutput, optional_chance)
+        Dim hasChance As Boolean = Integer.TryParse(parts(parts.Count - 1), optional_chance)
 
         If hasChance Then
             For i As Integer = 0 To parts.Count - 2
@@ -81,7 +78,7 @@ Partial Public Class PonyActionChain
                 End Try
             Next
 
-            Return New PonyActionChain(actionList, pony, CInt(parts(parts.Count - 1)))
+            Return New PonyActionChain(actionList, pony, optional_chance)
         Else
             For i As Integer = 0 To parts.Count - 1
                 Try

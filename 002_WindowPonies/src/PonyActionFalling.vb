@@ -40,9 +40,7 @@ Public Class PonyActionFalling
     'x speed, y speed, right facing image, left facing image
     'Example: "0, 40, fallright.png, fallleft.png"
     Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionFalling
-        Dim s As String = str
-
-        Dim parts() As String = s.Split(",")
+        Dim parts() As String = str.Split(",")
 
         ' Four parts mean no chance and five mean the last part is the chance. Any other count
         ' returns Nothing.

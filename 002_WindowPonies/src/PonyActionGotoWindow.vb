@@ -87,9 +87,7 @@ Public Class PonyActionGotoWindow
         End If
     End Sub
     Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionGotoWindow
-        Dim s As String = str
-
-        Dim parts() As String = s.Split(",")
+        Dim parts() As String = str.Split(",")
 
         ' Five parts mean the last one is the chance, and four mean a chance of 0. Any other count
         ' returns Nothing.

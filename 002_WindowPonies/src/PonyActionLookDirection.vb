@@ -25,21 +25,21 @@ Partial Public Class PonyActionLookDirection
     ''' last constructor argument, 0 when absent. Any other word or field count returns Nothing.
     ''' </summary>
     Public Shared Function fromString(ByRef str As String, ByRef pony As Pony) As PonyActionLookDirection
-        Dim test() As String = str.Split(",")
-        If test.Length = 1 Then
-            Select Case test(0)
+        Dim parts() As String = str.Split(",")
+        If parts.Length = 1 Then
+            Select Case parts(0)
                 Case "right"
                     Return New PonyActionLookDirection(True, pony, 0)
                 Case "left"
                     Return New PonyActionLookDirection(False, pony, 0)
             End Select
         End If
-        If test.Length = 2 Then
-            Select Case test(0)
+        If parts.Length = 2 Then
+            Select Case parts(0)
                 Case "right"
-                    Return New PonyActionLookDirection(True, pony, test(1))
+                    Return New PonyActionLookDirection(True, pony, parts(1))
                 Case "left"
-                    Return New PonyActionLookDirection(False, pony, test(1))
+                    Return New PonyActionLookDirection(False, pony, parts(1))
             End Select
         End If
         Return Nothing

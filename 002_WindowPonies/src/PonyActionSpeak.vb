@@ -35,12 +35,12 @@ Partial Public Class PonyActionSpeak
     ''' adds a field, so that line gives Nothing.
     ''' </summary>
     Public Shared Function fromString(ByRef str As String, ByRef pony As Pony) As PonyActionSpeak
-        Dim test() As String = str.Split(",")
-        If test.Length = 3 Then
-            Return New PonyActionSpeak(test(0), test(1), pony, test(2))
+        Dim parts() As String = str.Split(",")
+        If parts.Length = 3 Then
+            Return New PonyActionSpeak(parts(0), parts(1), pony, parts(2))
         End If
-        If test.Length = 2 Then
-            Return New PonyActionSpeak(test(0), test(1), pony, 0)
+        If parts.Length = 2 Then
+            Return New PonyActionSpeak(parts(0), parts(1), pony, 0)
         End If
         Return Nothing
     End Function

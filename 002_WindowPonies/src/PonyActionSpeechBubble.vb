@@ -37,18 +37,12 @@ Partial Public Class PonyActionSpeechBubble
     ''' return Nothing.
     ''' </summary>
     Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionSpeechBubble
-        Dim test() As String = str.Split(",")
-        Dim pathString As String
-        Dim imag As Image
-        If test.Length = 3 Then
-            pathString = path & IO.Path.DirectorySeparatorChar & test(0).Trim
-            imag = CachedImageLoader.load(pathString)
-            Return New PonyActionSpeechBubble(imag, test(1), pony, test(2))
+        Dim parts() As String = str.Split(",")
+        If parts.Length = 3 Then
+            Return New PonyActionSpeechBubble(CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(0).Trim), parts(1), pony, parts(2))
         End If
-        If test.Length = 2 Then
-            pathString = path & IO.Path.DirectorySeparatorChar & test(0).Trim
-            imag = CachedImageLoader.load(pathString)
-            Return New PonyActionSpeechBubble(imag, test(1), pony, 0)
+        If parts.Length = 2 Then
+            Return New PonyActionSpeechBubble(CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(0).Trim), parts(1), pony, 0)
         End If
         Return Nothing
     End Function

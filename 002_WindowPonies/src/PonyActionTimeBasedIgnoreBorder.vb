@@ -50,24 +50,19 @@ Public Class PonyActionTimeBasedIgnoreBorder
     ''' Parsing and the min/max check match the base class.
     ''' </summary>
     Public Shared Shadows Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionTimeBased
-        Dim test() As String = str.Split(",")
-        Dim pathString As String
+        Dim parts() As String = str.Split(",")
         Dim imgR, imgL As Image
-        If test.Length = 8 Then
-            pathString = path & IO.Path.DirectorySeparatorChar & test(5).Trim
-            imgL = CachedImageLoader.load(pathString)
-            pathString = path & IO.Path.DirectorySeparatorChar & test(6).Trim
-            imgR = CachedImageLoader.load(pathString)
-            If CInt(test(2)) > CInt(test(3)) Then Return Nothing
-            Return New PonyActionTimeBasedIgnoreBorder(test(0), test(1), test(2), test(3), test(4), imgL, imgR, pony, test(7))
+        If parts.Length = 8 Then
+            imgR = CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(5).Trim)
+            imgL = CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(6).Trim)
+            If CInt(parts(2)) > CInt(parts(3)) Then Return Nothing
+            Return New PonyActionTimeBasedIgnoreBorder(parts(0), parts(1), parts(2), parts(3), parts(4), imgR, imgL, pony, parts(7))
         End If
-        If test.Length = 7 Then
-            pathString = path & IO.Path.DirectorySeparatorChar & test(5).Trim
-            imgL = CachedImageLoader.load(pathString)
-            pathString = path & IO.Path.DirectorySeparatorChar & test(6).Trim
-            imgR = CachedImageLoader.load(pathString)
-            If CInt(test(2)) > CInt(test(3)) Then Return Nothing
-            Return New PonyActionTimeBasedIgnoreBorder(test(0), test(1), test(2), test(3), test(4), imgL, imgR, pony, 0)
+        If parts.Length = 7 Then
+            imgR = CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(5).Trim)
+            imgL = CachedImageLoader.load(path & IO.Path.DirectorySeparatorChar & parts(6).Trim)
+            If CInt(parts(2)) > CInt(parts(3)) Then Return Nothing
+            Return New PonyActionTimeBasedIgnoreBorder(parts(0), parts(1), parts(2), parts(3), parts(4), imgR, imgL, pony, 0)
         End If
         Return Nothing
     End Function
