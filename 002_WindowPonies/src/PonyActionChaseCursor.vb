@@ -14,7 +14,7 @@ Public Class PonyActionChaseCursor
     Friend realYSpeed As Integer
     Friend toleration As Integer
 
-    Friend test
+    Friend directionFactor As Integer
     Friend cursorReached As Boolean
 
 
@@ -39,7 +39,7 @@ Public Class PonyActionChaseCursor
         xDestination = Cursor.Position.X
         yDestination = Cursor.Position.Y
 
-        test = -1
+        directionFactor = -1
     End Sub
 
     Public Overrides Sub update()
@@ -73,12 +73,12 @@ Public Class PonyActionChaseCursor
 
         If distance < toleration / 1.2 Then
             cursorReached = False
-            test = 1
+            directionFactor = 1
         Else
-            test = -1
+            directionFactor = -1
         End If
 
-        realXSpeed = (((ownerPony.Location.X + ponyImageRight.Width / 2) - xDestination) / distance * xSpeed) * test 'moving away from the destination point if the pony's center is too close to it, moving toward the target otherwise. this prevents jitter.
+        realXSpeed = (((ownerPony.Location.X + ponyImageRight.Width / 2) - xDestination) / distance * xSpeed) * directionFactor 'moving away from the destination point if the pony's center is too close to it, moving toward the target otherwise. this prevents jitter.
         If (ownerPony.Location.X + ponyImageRight.Width / 2) - xDestination < 0 Then 'checks if destination is to the right of the pony's center position
             ' Facing is set even while standing still, so the image keeps turning toward the
             ' pointer.
@@ -86,7 +86,7 @@ Public Class PonyActionChaseCursor
         Else
             ownerPony.lookingRight = False
         End If
-        realYSpeed = (((ownerPony.Location.Y + ponyImageRight.Height / 2) - yDestination) / distance * ySpeed) * test
+        realYSpeed = (((ownerPony.Location.Y + ponyImageRight.Height / 2) - yDestination) / distance * ySpeed) * directionFactor
     End Sub
 
     Public Overrides Sub move()
@@ -100,10 +100,8 @@ Public Class PonyActionChaseCursor
     'Enter values in the following order:
     ' x speed, y speed, minimum duration, maximum duration, right facing image, left facing image
     'Example: "5, 7, 400, 600, right.png, left.png"
-    Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionChaseCursor
-        Dim s As String = str
-
-        Dim parts() As String = s.Split(",")
+    Public Shared Shadows Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionChaseCursor
+        Dim parts() As String = str.Split(",")
 
         ' Seven parts mean the last one is the chance, and six parts mean a chance of 0. Any other
         ' count returns Nothing.

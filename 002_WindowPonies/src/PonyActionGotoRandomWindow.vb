@@ -20,7 +20,7 @@ Public Class PonyActionGotoRandomWindow
     ''' <summary>
     ''' The callback delegate lives in a field, so one instance is reused for every enumeration.
     ''' </summary>
-    Private del = New MyDelegateCallBack(AddressOf EnumProc)
+    Private del As New MyDelegateCallBack(AddressOf EnumProc)
     ''' <summary>
     ''' Filters candidates and always returns 1 so enumeration continues. A rejected window is
     ''' simply not added.
@@ -148,9 +148,7 @@ Public Class PonyActionGotoRandomWindow
     End Sub
 
     Public Shared Function fromString(ByRef str As String, ByRef path As String, ByRef pony As Pony) As PonyActionGotoRandomWindow
-        Dim s As String = str
-
-        Dim parts() As String = s.Split(",")
+        Dim parts() As String = str.Split(",")
 
         ' Five parts mean the last one is the chance, and four mean a chance of 0. Any other count
         ' returns Nothing.

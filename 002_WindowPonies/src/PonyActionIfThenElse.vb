@@ -101,9 +101,9 @@ Partial Public Class PonyActionIfThenElse
     Private Function checkCondition(ByVal condition As PossibleConditions) As Boolean
         Select Case condition
             Case PossibleConditions.flyableForegroundWindow
-                Dim windowPtr As Object = GetForegroundWindow()
+                Dim windowPtr As Integer = GetForegroundWindow()
                 If IsNothing(windowPtr) Then Return False
-                Pony.GetWindowRect(CInt(windowPtr), windowBnds)
+                Pony.GetWindowRect(windowPtr, windowBnds)
                 If (windowBnds.Top = ownerPony.Location.Y) And (windowBnds.Left = ownerPony.Location.X) Then
                     Return False
                 End If
@@ -145,7 +145,7 @@ Partial Public Class PonyActionIfThenElse
         choosenAction = actionTrue
         ' Conditions are combined with AND. The first failure stops the loop, so later conditions
         ' such as the window enumeration are not evaluated.
-        For Each con As String In conditions
+        For Each con As PossibleConditions In conditions
             If Not checkCondition(con) Then
                 resultTrue = False
                 Exit For
@@ -193,9 +193,9 @@ Partial Public Class PonyActionIfThenElse
     ''' dictionary lookup throw.
     ''' </summary>
     Public Shared Function fromString(ByRef str As String, ByRef ownNameActions As Dictionary(Of String, PonyAction), ByRef pony As Pony) As PonyActionIfThenElse
-        Dim test() As String = str.Split(",")
-        If (test.Length = 4) Or (test.Length = 3) Or (test.Length = 2) Then
-            Dim condString() As String = test(0).Split("+")
+        Dim parts() As String = str.Split(",")
+        If (parts.Length = 4) Or (parts.Length = 3) Or (parts.Length = 2) Then
+            Dim condString() As String = parts(0).Split("+")
             Dim cons As New List(Of PossibleConditions)
             For i As Integer = 0 To condString.Length - 1
                 Select Case condString(i)
@@ -211,21 +211,21 @@ Partial Public Class PonyActionIfThenElse
                         Return Nothing
                 End Select
             Next
-            If test.Length = 4 Then
-                Return New PonyActionIfThenElse(cons, ownNameActions(test(1)), ownNameActions(test(2)), pony, test(3))
+            If parts.Length = 4 Then
+                Return New PonyActionIfThenElse(cons, ownNameActions(parts(1)), ownNameActions(parts(2)), pony, parts(3))
             End If
-            If test.Length = 3 Then
+            If parts.Length = 3 Then
                 Dim i As Integer = 0
                 ' With three fields, an integer third field is the chance, so "ground,walk,50" has
                 ' no else-branch. "ground,walk,fall" uses fall as the else-branch with chance 0.
-                If Integer.TryParse(test(2), i) Then
-                    Return New PonyActionIfThenElse(cons, ownNameActions(test(1)), Nothing, pony, test(2))
+                If Integer.TryParse(parts(2), i) Then
+                    Return New PonyActionIfThenElse(cons, ownNameActions(parts(1)), Nothing, pony, parts(2))
                 Else
-                    Return New PonyActionIfThenElse(cons, ownNameActions(test(1)), ownNameActions(test(2)), pony, 0)
+                    Return New PonyActionIfThenElse(cons, ownNameActions(parts(1)), ownNameActions(parts(2)), pony, 0)
                 End If
             End If
-            If test.Length = 2 Then
-                Return New PonyActionIfThenElse(cons, ownNameActions(test(1)), Nothing, pony, 0)
+            If parts.Length = 2 Then
+                Return New PonyActionIfThenElse(cons, ownNameActions(parts(1)), Nothing, pony, 0)
             End If
         End If
         Return Nothing
